@@ -61,7 +61,7 @@ Partial Class Form_QuetionBox
         Me.Panel_Main.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.Panel_Main.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.Panel_Main.BackgroundImage = Global.My.Resources.Resource_Messenger.알림창_배경
+        Me.Panel_Main.BackgroundImage = Global.Resource_Messenger.알림창_배경
         Me.Panel_Main.Controls.Add(Me.LinkLabel_Cancel)
         Me.Panel_Main.Controls.Add(Me.LinkLabel_Ok)
         Me.Panel_Main.Controls.Add(Me.Ok_Button)
@@ -108,7 +108,7 @@ Partial Class Form_QuetionBox
         'Ok_Button
         '
         Me.Ok_Button.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.Ok_Button.Image = Global.My.Resources.Resource_Messenger.확인
+        Me.Ok_Button.Image = Global.Resource_Messenger.확인
         Me.Ok_Button.Location = New System.Drawing.Point(234, 50)
         Me.Ok_Button.Name = "Ok_Button"
         Me.Ok_Button.Size = New System.Drawing.Size(16, 16)
@@ -119,7 +119,7 @@ Partial Class Form_QuetionBox
         'Close_Button
         '
         Me.Close_Button.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.Close_Button.Image = Global.My.Resources.Resource_Messenger.취소
+        Me.Close_Button.Image = Global.Resource_Messenger.취소
         Me.Close_Button.Location = New System.Drawing.Point(287, 50)
         Me.Close_Button.Name = "Close_Button"
         Me.Close_Button.Size = New System.Drawing.Size(16, 16)
@@ -151,7 +151,7 @@ Partial Class Form_QuetionBox
         '
         Me.PictureBox_Close.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.PictureBox_Close.Cursor = System.Windows.Forms.Cursors.Hand
-        Me.PictureBox_Close.Image = Global.My.Resources.Resource_Messenger.닫기1
+        Me.PictureBox_Close.Image = Global.Resource_Messenger.닫기1
         Me.PictureBox_Close.Location = New System.Drawing.Point(319, 5)
         Me.PictureBox_Close.Name = "PictureBox_Close"
         Me.PictureBox_Close.Size = New System.Drawing.Size(15, 15)
@@ -174,7 +174,7 @@ Partial Class Form_QuetionBox
         '
         Me.PictureBox_Title.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.PictureBox_Title.BackgroundImage = Global.My.Resources.Resource_Messenger.타이틀바
+        Me.PictureBox_Title.BackgroundImage = Global.Resource_Messenger.타이틀바
         Me.PictureBox_Title.Location = New System.Drawing.Point(0, 0)
         Me.PictureBox_Title.Name = "PictureBox_Title"
         Me.PictureBox_Title.Size = New System.Drawing.Size(338, 25)

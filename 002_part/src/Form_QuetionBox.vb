@@ -52,7 +52,7 @@ Public Class Form_QuetionBox
         Ok_Button.Region = GetRegion(Ok_Button.Image, False)
         Close_Button.Region = GetRegion(Close_Button.Image, False)
         ' Background mode returns at once, so the sound does not delay the dialog.
-        My.Computer.Audio.Play(My.Resources.Resource_Messenger.효과음_알림, AudioPlayMode.Background)
+        My.Computer.Audio.Play(Resource_Messenger.효과음_알림, AudioPlayMode.Background)
     End Sub
 
     Private Sub PictureBox_Ok_Click(sender As Object, e As EventArgs) Handles Ok_Button.Click
@@ -65,38 +65,38 @@ Public Class Form_QuetionBox
         Me.Close()
     End Sub
     Private Sub Ok_Button_MouseHover(sender As Object, e As EventArgs) Handles Ok_Button.MouseHover
-        Ok_Button.Image = My.Resources.Resource_Messenger.확인_흐림
+        Ok_Button.Image = Resource_Messenger.확인_흐림
     End Sub
 
     Private Sub Ok_Button_MouseLeave(sender As Object, e As EventArgs) Handles Ok_Button.MouseLeave
-        Ok_Button.Image = My.Resources.Resource_Messenger.확인
+        Ok_Button.Image = Resource_Messenger.확인
     End Sub
 
     Private Sub Close_Button_MouseHover(sender As Object, e As EventArgs) Handles Close_Button.MouseHover
-        Close_Button.Image = My.Resources.Resource_Messenger.취소_흐림
+        Close_Button.Image = Resource_Messenger.취소_흐림
     End Sub
 
     Private Sub Close_Button_MouseLeave(sender As Object, e As EventArgs) Handles Close_Button.MouseLeave
-        Close_Button.Image = My.Resources.Resource_Messenger.취소
+        Close_Button.Image = Resource_Messenger.취소
     End Sub
 
     ''' <summary>
     ''' Shows the pressed image, and MouseUp restores the normal one and closes.
     ''' </summary>
     Private Sub PictureBox_Close_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox_Close.MouseDown
-        PictureBox_Close.Image = My.Resources.Resource_Messenger.닫기3
+        PictureBox_Close.Image = Resource_Messenger.닫기3
     End Sub
 
     Private Sub PictureBox_Close_MouseHover(sender As Object, e As EventArgs) Handles PictureBox_Close.MouseHover
-        PictureBox_Close.Image = My.Resources.Resource_Messenger.닫기2
+        PictureBox_Close.Image = Resource_Messenger.닫기2
     End Sub
 
     Private Sub PictureBox_Close_MouseLeave(sender As Object, e As EventArgs) Handles PictureBox_Close.MouseLeave
-        PictureBox_Close.Image = My.Resources.Resource_Messenger.닫기1
+        PictureBox_Close.Image = Resource_Messenger.닫기1
     End Sub
 
     Private Sub PictureBox_Close_MouseUp(sender As Object, e As MouseEventArgs) Handles PictureBox_Close.MouseUp
-        PictureBox_Close.Image = My.Resources.Resource_Messenger.닫기1
+        PictureBox_Close.Image = Resource_Messenger.닫기1
         Me.Result = False
         Me.Close()
     End Sub

@@ -1,6 +1,7 @@
 ' Stand-in for the Windows service control manager (System.ServiceProcess) where Windows is not to be had.
 ' A service is registered under HKLM\SYSTEM\CurrentControlSet\Services\<name> (DisplayName, ImagePath);
-' a running service keeps "<process id> <status>" in <temp>/services/<name>.state, and a controller
+' a running service keeps "<process id> <status>" in <temp>/services/<name in lower case>.state
+' (service names are case-insensitive, and the registry keeps its key names in lower case); a controller
 ' reads its status from that file and from whether that process still lives.
 Imports System.ComponentModel
 Imports System.IO
@@ -42,7 +43,7 @@ Namespace System.ServiceProcess
         Public Const ServicesKey As String = "SYSTEM\CurrentControlSet\Services"
 
         Private Function StateFile(ByVal Name As String) As String
-            Return Path.Combine(Path.GetTempPath(), "services", Name & ".state")
+            Return Path.Combine(Path.GetTempPath(), "services", Name.ToLowerInvariant() & ".state")
         End Function
 
         Public Sub WriteState(ByVal Name As String, ByVal Status As ServiceControllerStatus)
