@@ -1,13 +1,16 @@
 #!/bin/sh
-# Builds every project in order: the stand-ins, the server, the manager, then the tests.
+# Builds every project in order: the stand-ins, the server, the manager, the setup program
+# (which carries the two), then the tests.
 # "./build.sh test" also runs the tests under Mono and prints each runner's summary; the
-# manager's tests open windows, so they need a display (xvfb-run -a ./build.sh test).
+# manager's and setup's tests open windows, so they need a display (xvfb-run -a ./build.sh test).
 set -e
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all PATH="$PWD/stubs/cmd/bin:$PATH" MONO_PATH="$PWD/stubs/OleDb/bin:$PWD/stubs/ServiceProcess/bin"
 for project in stubs/OleDb/OleDb.vbproj stubs/ServiceProcess/ServiceProcess.vbproj \
-               001_part/src/App.vbproj 002_part/src/App.vbproj \
-               tests/Server.Tests/Server.Tests.vbproj tests/Manager.Tests/Manager.Tests.vbproj; do
+               stubs/IWshRuntimeLibrary/IWshRuntimeLibrary.vbproj stubs/cmd/cmd.vbproj \
+               001_part/src/App.vbproj 002_part/src/App.vbproj 003_My/src/App.vbproj \
+               tests/Server.Tests/Server.Tests.vbproj tests/Manager.Tests/Manager.Tests.vbproj \
+               tests/Setup.Tests/Setup.Tests.vbproj; do
   dotnet build "$project" -nologo -v quiet -clp:ErrorsOnly
 done
 [ "$1" = "test" ] || exit 0

@@ -91,21 +91,21 @@ Public Class Form_Main
         Try    '파일 확장 
             Dim Array As Byte() = Resource_UI.Core_Messenger_Server
             ' Writes with append False, so a file already there is replaced.
-            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & ".\Core Messenger Server.exe", Array, False)
+            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\Core Messenger Server.exe", Array, False)
         Catch
             DisplayError("파일을 확장할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
         End Try
         Try    '파일 확장 
             Dim Array As Byte() = Resource_UI.Core_Messenger_Server_Manager
-            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & ".\Core Messenger Server Manager.exe", Array, False)
+            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\Core Messenger Server Manager.exe", Array, False)
         Catch
             DisplayError("파일을 확장할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
         End Try
         Try    '파일 확장 
             Dim Array As Byte() = Resource_UI.Core_Messenger
-            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & ".\Core Messenger.mdb", Array, False)
+            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\Core Messenger.mdb", Array, False)
         Catch
             DisplayError("파일을 확장할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
