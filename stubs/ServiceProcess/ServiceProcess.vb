@@ -48,7 +48,9 @@ Namespace System.ServiceProcess
 
         Public Sub WriteState(ByVal Name As String, ByVal Status As ServiceControllerStatus)
             Directory.CreateDirectory(Path.GetDirectoryName(StateFile(Name)))
-            File.WriteAllText(StateFile(Name), Process.GetCurrentProcess().Id & " " & CInt(Status))
+            ' Written aside and renamed, so a controller never reads a half-written file.
+            File.WriteAllText(StateFile(Name) & ".new", Process.GetCurrentProcess().Id & " " & CInt(Status))
+            Syscall.rename(StateFile(Name) & ".new", StateFile(Name))
         End Sub
 
         ' The recorded status holds while the recorded process lives; without it the service is stopped.
