@@ -28,10 +28,6 @@ Namespace System.Data.OleDb
             Connection.Open()
         End Sub
 
-        Public Sub Close()
-            Connection.Close()
-        End Sub
-
         Public Sub Dispose() Implements IDisposable.Dispose
             Connection.Dispose()
         End Sub
@@ -110,10 +106,7 @@ Namespace System.Data.OleDb
         End Sub
 
         ' The value is converted to the parameter's type, as OLE DB does: an Integer given "5" sends 5.
-        Public Property Value As Object
-            Get
-                Return Parameter.Value
-            End Get
+        Public WriteOnly Property Value As Object
             Set(ByVal value As Object)
                 If DataType = OleDbType.Integer Then
                     Parameter.Value = Convert.ToInt32(value)
@@ -125,8 +118,6 @@ Namespace System.Data.OleDb
     End Class
 
     Public Class OleDbDataReader
-        Implements IDisposable
-
         Private ReadOnly Reader As MySqlDataReader
 
         Friend Sub New(ByVal Reader As MySqlDataReader)
@@ -145,10 +136,6 @@ Namespace System.Data.OleDb
 
         Public Sub Close()
             Reader.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Reader.Dispose()
         End Sub
     End Class
 
