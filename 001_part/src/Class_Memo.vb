@@ -3,7 +3,8 @@ Imports System.IO
 ''' <summary>
 ''' One memo attachment on its way in (mode 1, upload) or out (mode 2, download), stored at
 ''' FileStorageFolder & ".\" & memo id & "_" & file name. Chunks travel as Base64 text. An upload
-''' opens the file for appending, so it resumes after what is already stored. Close also takes the
+''' opens the file for appending, so it resumes after what is already stored; an earlier upload of
+''' the same file that is still registered (its connection lost) is closed first. Close also takes the
 ''' transfer out of MemoClassList, and a transfer closes itself once the whole file has passed.
 ''' </summary>
 Public Class Class_Memo
@@ -22,6 +23,7 @@ Public Class Class_Memo
         Try
             Dim FilePath As String = ServerInfo.FileStorageFolder & ".\" & MemoID & "_" & FileName
             If Mode = 1 Then
+                If MemoClassList.ContainsKey(MemoKey) Then MemoClassList(MemoKey).Close()
                 Directory.CreateDirectory(ServerInfo.FileStorageFolder & ".\")
                 MemoFile = New FileStream(FilePath, FileMode.Append, FileAccess.Write)
             Else

@@ -295,16 +295,18 @@ Public Class ServerTests
         Call New Random(7).NextBytes(Content)
         Dim Size As String = Content.Length.ToString()
 
+        ' A first upload is cut off after one chunk by a dropped connection; on a new connection it
+        ' resumes from what is stored.
+        Using Dropped As New MessengerClient
+            Dropped.Login("alice", "a1")
+            Dropped.Send("BH", "1" & Chr(2) & "m5" & Chr(2) & "data.bin" & Chr(2) & Size, Crypt4)
+            Assert.Equal({"1", "m5" & Chr(2) & "data.bin" & Chr(2) & "0"}, Dropped.Receive("BI", Crypt4))
+            Dropped.Send("BI", "m5" & Chr(2) & "data.bin" & Chr(2) & Convert.ToBase64String(Content, 0, 8000), Crypt4)
+            Assert.Equal({"1", "m5" & Chr(2) & "data.bin" & Chr(2) & "8000"}, Dropped.Receive("BI", Crypt4))
+        End Using
+
         Using Alice As New MessengerClient
             Alice.Login("alice", "a1")
-
-            ' A first upload stops after one chunk; a second one resumes from what is stored.
-            Alice.Send("BH", "1" & Chr(2) & "m5" & Chr(2) & "data.bin" & Chr(2) & Size, Crypt4)
-            Assert.Equal({"1", "m5" & Chr(2) & "data.bin" & Chr(2) & "0"}, Alice.Receive("BI", Crypt4))
-            Alice.Send("BI", "m5" & Chr(2) & "data.bin" & Chr(2) & Convert.ToBase64String(Content, 0, 8000), Crypt4)
-            Assert.Equal({"1", "m5" & Chr(2) & "data.bin" & Chr(2) & "8000"}, Alice.Receive("BI", Crypt4))
-            MemoClassList("m5_data.bin_1").Close()
-
             Alice.Send("BH", "1" & Chr(2) & "m5" & Chr(2) & "data.bin" & Chr(2) & Size, Crypt4)
             Assert.Equal({"1", "m5" & Chr(2) & "data.bin" & Chr(2) & "8000"}, Alice.Receive("BI", Crypt4))
             Alice.Send("BI", "m5" & Chr(2) & "data.bin" & Chr(2) & Convert.ToBase64String(Content, 8000, Content.Length - 8000), Crypt4)
@@ -316,9 +318,14 @@ Public Class ServerTests
                 Alice.Send("BK", "m5" & Chr(2) & "data.bin" & Chr(2) & Downloaded.Count, Crypt4)
                 Dim Answer() As String = Alice.Receive("BK", Crypt4)
                 Assert.Equal("1", Answer(0))
-                Downloaded.AddRange(Convert.FromBase64String(Split(Answer(1), Chr(2))(2)))
-            Loop While MemoClassList.ContainsKey("m5_data.bin_2")
+                Dim Chunk() As Byte = Convert.FromBase64String(Split(Answer(1), Chr(2))(2))
+                Assert.NotEmpty(Chunk)
+                Downloaded.AddRange(Chunk)
+            Loop While Downloaded.Count < Content.Length
             Assert.Equal(Content, Downloaded.ToArray())
+            ' The download closed itself at the end of the file.
+            Alice.Send("BK", "m5" & Chr(2) & "data.bin" & Chr(2) & "0", Crypt4)
+            Assert.Equal({"2", "m5" & Chr(2) & "data.bin"}, Alice.Receive("BK", Crypt4))
 
             ' A cancelled upload leaves no file; a download of a missing file answers 3.
             Alice.Send("BH", "1" & Chr(2) & "m6" & Chr(2) & "gone.bin" & Chr(2) & "100", Crypt4)
