@@ -2,10 +2,11 @@ Imports System.IO
 
 ''' <summary>
 ''' One memo attachment on its way in (mode 1, upload) or out (mode 2, download), stored at
-''' FileStorageFolder & ".\" & memo id & "_" & file name. Chunks travel as Base64 text. An upload
-''' opens the file for appending, so it resumes after what is already stored; an earlier upload of
-''' the same file that is still registered (its connection lost) is closed first. Close also takes the
-''' transfer out of MemoClassList, and a transfer closes itself once the whole file has passed.
+''' FileStorageFolder & ".\" & memo id & "_" & file name, of which only the last path part is kept.
+''' Chunks travel as Base64 text. An upload opens the file for appending, so it resumes after what is
+''' already stored; an earlier upload of the same file that is still registered (its connection lost)
+''' is closed first. Close also takes the transfer out of MemoClassList, and a transfer closes itself
+''' once the whole file has passed.
 ''' </summary>
 Public Class Class_Memo
     Public Const ChunkSize As Integer = 8192
@@ -21,7 +22,7 @@ Public Class Class_Memo
         MemoKey = MemoID & "_" & FileName & "_" & Mode
         FileSize = Size
         Try
-            Dim FilePath As String = ServerInfo.FileStorageFolder & ".\" & MemoID & "_" & FileName
+            Dim FilePath As String = ServerInfo.FileStorageFolder & ".\" & Path.GetFileName(MemoID & "_" & FileName)
             If Mode = 1 Then
                 If MemoClassList.ContainsKey(MemoKey) Then MemoClassList(MemoKey).Close()
                 Directory.CreateDirectory(ServerInfo.FileStorageFolder & ".\")

@@ -52,6 +52,8 @@ Public Class Class_Process
                 ResultValue = 9
             End If
         Catch
+            ResultValue = 2
+            TransData = ""
         Finally
             MessengerDatabase.Close()
             MessengerDatabase.Disconnect()
@@ -241,14 +243,14 @@ Public Class Class_Process
                                 TempUserClass.IsLogin = False
                                 TransData = "3" & Chr(2) & TempData(0)
                             Else
-                                If UserClassList.ContainsKey(LCase(TempData(0))) Then
-                                    TempUser = UserClassList.Item(LCase(TempData(0)))
-                                    TempUser.UserID = ""
-                                    TempUser.IsLogin = False
-                                    UserClassList.Remove(LCase(TempData(0)))
-                                    TempUser.SendData("AR" & ResultValue.ToString & Crypt1.EncryptData(TempUser.UserID))
-                                End If
                                 SyncLock UserClassList
+                                    If UserClassList.ContainsKey(LCase(TempData(0))) Then
+                                        TempUser = UserClassList.Item(LCase(TempData(0)))
+                                        TempUser.UserID = ""
+                                        TempUser.IsLogin = False
+                                        UserClassList.Remove(LCase(TempData(0)))
+                                        TempUser.SendData("AR" & ResultValue.ToString & Crypt1.EncryptData(LCase(TempData(0))))
+                                    End If
                                     UserClassList.Add(LCase(TempData(0)), TempUserClass)
                                 End SyncLock
                                 With TempUserClass
@@ -480,7 +482,9 @@ Public Class Class_Process
                     End If
                 End If
                 TempUserClass.IsLogin = False
-                UserClassList.Remove(TempUserClass.UserID)
+                SyncLock UserClassList
+                    UserClassList.Remove(TempUserClass.UserID)
+                End SyncLock
             End If
         Catch
         Finally
@@ -518,6 +522,7 @@ Public Class Class_Process
                         .DBCommand.ExecuteNonQuery()
                     End With
                 Catch
+                    ResultValue = 2
                 Finally
                     MessengerDatabase.DBCommand.Parameters.Clear()
                 End Try
@@ -749,6 +754,7 @@ Public Class Class_Process
                             .DBCommand.ExecuteNonQuery()
                         End With
                     Catch
+                        Throw
                     Finally
                         MessengerDatabase.DBCommand.Parameters.Clear()
                     End Try
@@ -1092,9 +1098,9 @@ Public Class Class_Process
                     If MessengerDatabase.ExecuteCount(TempQuery) = 0 Then
                         TempData = Split(TempFileName, Chr(3))
                         For i = 0 To TempData.GetUpperBound(0) Step 2
-                            If My.Computer.FileSystem.FileExists(ServerInfo.FileStorageFolder & ".\" & TempMemoID & "_" & TempData(i)) Then
+                            If My.Computer.FileSystem.FileExists(ServerInfo.FileStorageFolder & ".\" & System.IO.Path.GetFileName(TempMemoID & "_" & TempData(i))) Then
                                 Try
-                                    My.Computer.FileSystem.DeleteFile(ServerInfo.FileStorageFolder & ".\" & TempMemoID & "_" & TempData(i))
+                                    My.Computer.FileSystem.DeleteFile(ServerInfo.FileStorageFolder & ".\" & System.IO.Path.GetFileName(TempMemoID & "_" & TempData(i)))
                                 Catch
                                 End Try
                             End If
@@ -1137,12 +1143,12 @@ Public Class Class_Process
 
         Try
             If MessengerDatabase.Connect Then
-                TempQuery = "Delete From TB_SendDetailMemoBox Where MemoID = '" & SqlText(TempData(0)) & "' And DestinationID = '" & SqlText(TempData(1)) & "'"
+                TempQuery = "Delete From TB_SendDetailMemoBox Where MemoID = '" & SqlText(TempData(0)) & "' And DestinationID = '" & SqlText(TempData(1)) & "' And MemoID In (Select MemoID From TB_SendMemoBox Where SenderID = '" & TempUserClass.UserID & "')"
                 MessengerDatabase.Execute(TempQuery)
                 TempQuery = "Select Count(ID) From TB_SendDetailMemoBox Where MemoID = '" & SqlText(TempData(0)) & "'"
                 MessengerDatabase.Close()
                 If MessengerDatabase.ExecuteCount(TempQuery) = 0 Then
-                    TempQuery = "Delete From TB_SendMemoBox Where MemoID = '" & SqlText(TempData(0)) & "'"
+                    TempQuery = "Delete From TB_SendMemoBox Where MemoID = '" & SqlText(TempData(0)) & "' And SenderID = '" & TempUserClass.UserID & "'"
                     MessengerDatabase.Close()
                     MessengerDatabase.Execute(TempQuery)
                 End If
@@ -1216,6 +1222,7 @@ Public Class Class_Process
 
         Try
             UserList = Split(TempData(2), Chr(3))
+            TempData(1) = TempUserClass.UserID
             If MessengerDatabase.Connect Then
                 For Each TempUserClass2In In UserList
                     If (TempUserClass2In IsNot Nothing) AndAlso (TempUserClass2In.Length > 0) Then
@@ -1296,6 +1303,7 @@ Public Class Class_Process
 
         Try
             UserList = Split(TempData(2), Chr(3))
+            TempData(1) = TempUserClass.UserID
             If MessengerDatabase.Connect Then
                 Try
                     MessengerDatabase.Close()
@@ -1453,7 +1461,7 @@ Public Class Class_Process
                 TempClassMemo = MemoClassList.Item(TempData(1) & "_" & TempData(2) & "_1")
                 TempClassMemo.Close()
                 TempClassMemo = Nothing
-                System.IO.File.Delete(ServerInfo.FileStorageFolder & ".\" & TempData(1) & "_" & TempData(2))
+                System.IO.File.Delete(ServerInfo.FileStorageFolder & ".\" & System.IO.Path.GetFileName(TempData(1) & "_" & TempData(2)))
             End If
         Catch
         End Try
@@ -1944,13 +1952,13 @@ GetFileDataError:
                     With MessengerDatabase
                         .DBCommand.CommandText = "Insert Into TB_DialogBox (DialogID, UserID, DialogDateTime, DialogUser, DialogTitle, DialogData) Values (@DialogID, @UserID, @DialogDateTime, @DialogUser, @DialogTitle, @DialogData)"
                         .DBCommand.Parameters.Add("@DialogID", OleDb.OleDbType.VarChar, TempData(0).Length + 15)
-                        .DBCommand.Parameters.Add("@UserID", OleDb.OleDbType.VarChar, TempData(1).Length)
+                        .DBCommand.Parameters.Add("@UserID", OleDb.OleDbType.VarChar, TempUserClass.UserID.Length)
                         .DBCommand.Parameters.Add("@DialogDateTime", OleDb.OleDbType.VarChar, 14)
                         .DBCommand.Parameters.Add("@DialogUser", OleDb.OleDbType.VarChar, TempData(2).Length)
                         .DBCommand.Parameters.Add("@DialogTitle", OleDb.OleDbType.VarChar, TempData(3).Length)
                         .DBCommand.Parameters.Add("@DialogData", OleDb.OleDbType.VarChar, TempData(4).Length)
                         .DBCommand.Parameters("@DialogID").Value = TempData(0) & "-" & Format(Now, "yyyyMMddHHmmss")
-                        .DBCommand.Parameters("@UserID").Value = TempData(1)
+                        .DBCommand.Parameters("@UserID").Value = TempUserClass.UserID
                         .DBCommand.Parameters("@DialogDateTime").Value = Format(Now, "yyyyMMddHHmmss")
                         .DBCommand.Parameters("@DialogUser").Value = TempData(2)
                         .DBCommand.Parameters("@DialogTitle").Value = TempData(3)
@@ -2108,6 +2116,7 @@ GetFileDataError:
         TransData = Crypt4.DecryptData(Mid(ProcessInfo.ProcessBuffer, 5))
 
         ResultValue = 1
+        If TempUserClass.Database IsNot Nothing Then TempUserClass.Database.Disconnect()
         TempUserClass.Database = New Class_Database
         If TempUserClass.Database IsNot Nothing Then
             If TempUserClass.Database.Connect Then

@@ -5,6 +5,8 @@ Public Class Class_User
     Private TotalReceiveBuffer() As Byte
     Private TotalReceiveBufferSize As Integer
     Private InternalReceiveBuffer(32767) As Byte
+    ' Room for the largest packet: a 16 MiB MEDIUMTEXT field, encrypted and Base64-encoded.
+    Private Const MaxReceiveBufferSize As Integer = 33554432
 
     Private UserSocket As Socket
 
@@ -34,6 +36,10 @@ Public Class Class_User
             End If
 
             TotalReceiveBufferSize += ReceiveBufferSize
+            If (TotalReceiveBufferSize > MaxReceiveBufferSize) Then
+                Me.SocketClose()
+                Exit Sub
+            End If
             ReDim Preserve TotalReceiveBuffer(TotalReceiveBufferSize - 1)
 
             Array.Copy(InternalReceiveBuffer, 0, TotalReceiveBuffer, TotalReceiveBufferSize - ReceiveBufferSize, ReceiveBufferSize)

@@ -3,10 +3,10 @@ Imports Microsoft.Win32
 Module Module_Registry
     Public Function ReadRegKey(ByVal KeyString As String, ByVal KeyName As String, ByVal DefaultValue As Object) As Object
         Try
-            Dim KeyValue As Object = Registry.LocalMachine.CreateSubKey(KeyString).GetValue(KeyName)
+            Dim KeyValue As Object = Registry.GetValue(Registry.LocalMachine.Name & "\" & KeyString, KeyName, Nothing)
 
             If (KeyValue Is Nothing) Then
-                Registry.LocalMachine.CreateSubKey(KeyString).SetValue(KeyName, DefaultValue)
+                Registry.SetValue(Registry.LocalMachine.Name & "\" & KeyString, KeyName, DefaultValue)
 
                 KeyValue = DefaultValue
             End If
@@ -22,7 +22,7 @@ Module Module_Registry
 
     Public Function WriteRegKey(ByVal KeyString As String, ByVal KeyName As String, ByVal KeyValue As Object) As Boolean
         Try
-            Registry.LocalMachine.CreateSubKey(KeyString).SetValue(KeyName, KeyValue)
+            Registry.SetValue(Registry.LocalMachine.Name & "\" & KeyString, KeyName, KeyValue)
             Registry.LocalMachine.Close()
 
             Return True

@@ -110,6 +110,8 @@ Public Class Service
                     End Using
                 End Using
             Catch ex As Exception
+                Console.Error.WriteLine(ex.Message)
+                Environment.ExitCode = 1
             End Try
             ' Leaving here keeps an install or uninstall run from ever reaching ServiceBase.Run.
             Exit Sub

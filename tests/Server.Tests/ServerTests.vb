@@ -278,9 +278,16 @@ Public Class ServerTests
             Bob.Send("AT", Join({"m2", "bob", "alice" & Chr(3), "font", "Forwarded", "", "Fw"}, Chr(2)), Crypt2)
             Assert.Equal("1", Bob.Receive("AZ", Crypt2)(0))
             Assert.StartsWith("m2" & Chr(2) & "bob", Alice.Receive("AS", Crypt2)(1))
+            ' A memo's sender is the user who sends it, whatever its sender field says.
+            Bob.Send("AS", Join({"m3", "alice", "alice" & Chr(3), "font", "Reply", "", "Re", "0"}, Chr(2)), Crypt2)
+            Assert.StartsWith("m3" & Chr(2) & "bob", Alice.Receive("AS", Crypt2)(1))
 
             Bob.Send("AI", "m1", Crypt2)
             Assert.Equal("1", Bob.Receive("AI", Crypt2)(0))
+            ' Only its sender takes a memo out of the sent box.
+            Bob.Send("AJ", "m1" & Chr(2) & "bob", Crypt2)
+            Assert.Equal("1", Bob.Receive("AJ", Crypt2)(0))
+            Assert.Equal("m1", ServerFixture.QueryValue("Select MemoID From TB_SendMemoBox Where MemoID = 'm1'"))
             Alice.Send("AJ", "m1" & Chr(2) & "bob", Crypt2)
             Assert.Equal("1", Alice.Receive("AJ", Crypt2)(0))
             Assert.Null(ServerFixture.QueryValue("Select MemoID From TB_GetMemoBox Where MemoID = 'm1'"))
@@ -339,8 +346,9 @@ Public Class ServerTests
     ' S13
     <Fact>
     Public Sub ChatLogsAreSavedListedReadAndDeleted()
-        Using Alice As New MessengerClient
+        Using Alice As New MessengerClient, Bob As New MessengerClient
             Alice.Login("alice", "a1")
+            Bob.Login("bob", "b1")
 
             Alice.Send("BA", Join({"room1", "alice", "alice" & Chr(3) & "bob", "Chat with Bob", "log text"}, Chr(2)), Crypt2)
             Alice.Send("BB", "", Crypt2)
@@ -355,6 +363,12 @@ Public Class ServerTests
             Alice.Send("BC", Entry(0), Crypt2)
             Assert.Equal("1", Alice.Receive("BC", Crypt2)(0))
             Assert.Null(ServerFixture.QueryValue("Select DialogID From TB_DialogBox"))
+
+            ' A chat log goes into the box of the user who saves it, whatever its user field says.
+            Bob.Send("BA", Join({"room2", "alice", "alice" & Chr(3) & "bob", "Chat with Alice", "log text"}, Chr(2)), Crypt2)
+            Bob.Send("BB", "", Crypt2)
+            Assert.Equal("0", Bob.Receive("BB", Crypt2)(0))
+            Assert.Equal("bob", ServerFixture.QueryValue("Select UserID From TB_DialogBox"))
         End Using
     End Sub
 
