@@ -302,7 +302,8 @@ Public Class Form_Main
         ' 입력이 완료된 상태인지 확인합니다.
         If Trim(TextBox1.Text) = "" Then
             ' Each check shows a message and returns at the first failure, so nothing is written
-            ' to the registry unless every check passes. Only blank-after-Trim input is rejected.
+            ' to the registry unless every check passes. Only blank-after-Trim input is rejected,
+            ' and a port that is not a whole number.
             ShowMessageBox(Me, "코어 메신저 서버 관리자", "데이터베이스 연결 문자열이 없습니다.\n연결 문자열을 입력해 주세요.", "", True)
             Exit Sub
         End If
@@ -312,12 +313,12 @@ Public Class Form_Main
             Exit Sub
         End If
 
-        If Trim(TextBox3.Text) = "" Then
+        If Not Integer.TryParse(TextBox3.Text, Nothing) Then
             ShowMessageBox(Me, "코어 메신저 서버 관리자", "메신저 서비스 포트가 없습니다.\n메신저 서비스 포트를 입력해 주세요.", "", True)
             Exit Sub
         End If
 
-        If Trim(TextBox6.Text) = "" Then
+        If Not Integer.TryParse(TextBox6.Text, Nothing) Then
             ShowMessageBox(Me, "코어 메신저 서버 관리자", "확장 서비스 포트가 없습니다.\n확장 서비스 포트를 입력해 주세요.", "", True)
             Exit Sub
         End If
@@ -349,9 +350,8 @@ Public Class Form_Main
         ' 환경설정 변경사항을 레지스트리에 적용합니다.
         WriteRegKey("Software\Soltato\Core Messenger Server", "ConnectionString", Trim(TextBox1.Text))
         WriteRegKey("Software\Soltato\Core Messenger Server", "FileStorage", Trim(TextBox2.Text))
-        ' Val reads only the leading number: " 8080 " gives 8080, "80a" gives 80 and "abc" gives
-        ' 0. The blank check does not catch "abc", so 0 would be written. The text fields are
-        ' written trimmed.
+        ' The port checks above let only whole numbers through, so Val reads the whole text. The
+        ' text fields are written trimmed.
         WriteRegKey("Software\Soltato\Core Messenger Server", "ServicePort", Val(TextBox3.Text))
         WriteRegKey("Software\Soltato\Core Messenger Server", "ExtendPort", Val(TextBox6.Text))
         WriteRegKey("Software\Soltato\Core Messenger Server", "MessengerURL", Trim(TextBox4.Text))
