@@ -165,13 +165,13 @@ Public Class Form_Main
             ' and shortcut point at that copy.
             My.Computer.FileSystem.CopyFile(Application.ExecutablePath, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName, True)
             ' Writing under LocalMachine needs administrator rights. Any failure in this block is
-            ' swallowed and install goes on. CreateSubKey opens the key if it already exists.
-            Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버").SetValue("DisplayIcon", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName)
-            Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버").SetValue("DisplayName", "코어 메신저 서버")
-            Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버").SetValue("DisplayVersion", "2.1.0.0")
-            Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버").SetValue("Publisher", "Soltato")
-            Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버").SetValue("UninstallString", Chr(34) & My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName & Chr(34) & " -uninstall")
-            Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버").SetValue("URLInfoAbout", "www.soltato.com")
+            ' swallowed and install goes on. SetValue creates the key if it does not exist yet.
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "DisplayIcon", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName)
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "DisplayName", "코어 메신저 서버")
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "DisplayVersion", "2.1.0.0")
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "Publisher", "Soltato")
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "UninstallString", Chr(34) & My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName & Chr(34) & " -uninstall")
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "URLInfoAbout", "www.soltato.com")
         Catch
         End Try
         Delay(300.0)    '조금 기다림 

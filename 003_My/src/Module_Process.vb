@@ -94,12 +94,14 @@ Module Module_Process
                 sc = New ServiceProcess.ServiceController("Core Messenger Server")
                 If sc.Status = ServiceProcess.ServiceControllerStatus.Running Then
                     sc.Stop()
-                    ' This waits at most 20 s. A timeout throws into the empty Catch, which skips
-                    ' the Dispose below.
+                    ' This waits at most 20 s. A timeout throws into the empty Catch, and the
+                    ' Finally still disposes the controller.
                     sc.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped, New TimeSpan(0, 0, 20))
                 End If
-                sc.Dispose()           '// 클래스 소멸
-            Catch : End Try
+            Catch
+            Finally
+                If sc IsNot Nothing Then sc.Dispose()           '// 클래스 소멸
+            End Try
         End If
 
         If "Core Messenger Server.exe".Length > 0 Then
