@@ -36,7 +36,7 @@ Public Class Form_Main
                     Try
                         ' The manager is launched only when the box is ticked, and a failed launch
                         ' is ignored.
-                        Process.Start(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server Manager.exe")
+                        Process.Start(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & ProgramFile)
                     Catch
                     End Try
                 End If
@@ -80,7 +80,7 @@ Public Class Form_Main
         Label_06.Text = "프로그램 폴더를 생성 합니다." '상황 표시 
         DisplayProgress(20)    '프로그레스 표시 
         Try    '만들기 
-            My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server")
+            My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder)
         Catch
             DisplayError("프로그램 폴더 생성을 실패 했습니다.")
             Exit Sub    '실패 했으면 끝
@@ -89,23 +89,20 @@ Public Class Form_Main
         Label_06.Text = "파일을 확장 합니다." '상황 표시 
         DisplayProgress(30)    '프로그레스 표시 
         Try    '파일 확장 
-            Dim Array As Byte() = Resource_UI.Core_Messenger_Server
             ' Writes with append False, so a file already there is replaced.
-            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\Core Messenger Server.exe", Array, False)
+            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\" & ServiceFile, Resource_UI.Core_Messenger_Server, False)
         Catch
             DisplayError("파일을 확장할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
         End Try
         Try    '파일 확장 
-            Dim Array As Byte() = Resource_UI.Core_Messenger_Server_Manager
-            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\Core Messenger Server Manager.exe", Array, False)
+            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\" & ProgramFile, Resource_UI.Core_Messenger_Server_Manager, False)
         Catch
             DisplayError("파일을 확장할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
         End Try
         Try    '파일 확장 
-            Dim Array As Byte() = Resource_UI.Core_Messenger
-            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\Core Messenger.mdb", Array, False)
+            My.Computer.FileSystem.WriteAllBytes(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID & "\Core Messenger.mdb", Resource_UI.Core_Messenger, False)
         Catch
             DisplayError("파일을 확장할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
@@ -116,7 +113,7 @@ Public Class Form_Main
         DisplayProgress(40)    '프로그레스 표시 
         Try    '설치 폴더로 복사 
             ' Overwrite is True, so files from an earlier install are replaced.
-            My.Computer.FileSystem.CopyDirectory(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID, My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server", True)
+            My.Computer.FileSystem.CopyDirectory(My.Computer.FileSystem.SpecialDirectories.Temp & ".\" & ProgramID, My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder, True)
         Catch
             DisplayError("파일을 복사할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
@@ -125,7 +122,7 @@ Public Class Form_Main
         Label_06.Text = "프로그램 그룹을 생성 합니다." '상황 표시 
         DisplayProgress(50)    '프로그레스 표시 
         Try    '프로그램 그룹 생성 
-            My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.SpecialDirectories.Programs & ".\코어 메신저 서버")
+            My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.SpecialDirectories.Programs & ".\" & LinkGroup)
         Catch
             DisplayError("프로그램 그룹을 생성할 수 없습니다.")
             Exit Sub    '실패 했으면 끝
@@ -135,14 +132,14 @@ Public Class Form_Main
         DisplayProgress(60)    '프로그레스 표시 
         Try    '바로 가기 생성
             ' Shortcut failures are not fatal, and install goes on without them.
-            CreateShortCut(My.Computer.FileSystem.SpecialDirectories.Programs & ".\코어 메신저 서버\코어 메신저 서버.lnk", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server Manager.exe", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server Manager.exe", "") '프로그램 그룹에 바로가기
+            CreateShortCut(My.Computer.FileSystem.SpecialDirectories.Programs & ".\" & LinkGroup & "\" & LinkName & ".lnk", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & ProgramFile, My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & ProgramFile, "") '프로그램 그룹에 바로가기
         Catch
         End Try
         Delay(300.0)    '조금 기다림 
         Label_06.Text = "바탕화면 바로가기를 생성 합니다." '상황 표시 
         DisplayProgress(70)    '프로그레스 표시 
         Try    '바로 가기 생성
-            CreateShortCut(My.Computer.FileSystem.SpecialDirectories.Desktop & ".\코어 메신저 서버.lnk", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server Manager.exe", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server Manager.exe", "") '바탕화면 바로가기
+            CreateShortCut(My.Computer.FileSystem.SpecialDirectories.Desktop & ".\" & LinkName & ".lnk", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & ProgramFile, My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & ProgramFile, "") '바탕화면 바로가기
         Catch
         End Try
         '레지스트리 설정
@@ -160,40 +157,40 @@ Public Class Form_Main
         ' no backslash, InStrRev gives 0 and the whole path is kept.
         Dim ModuleName As String = Mid(Application.ExecutablePath, InStrRev(Application.ExecutablePath, "\") + 1)    '모듈 이름 가져오기 
         Try    '파일 복사 
-            My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server")
+            My.Computer.FileSystem.CreateDirectory(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\" & ProgramFolder)
             ' The installer copies itself to the user's application data, and the uninstall entry
             ' and shortcut point at that copy.
-            My.Computer.FileSystem.CopyFile(Application.ExecutablePath, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName, True)
+            My.Computer.FileSystem.CopyFile(Application.ExecutablePath, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\" & ProgramFolder & "\" & ModuleName, True)
             ' Writing under LocalMachine needs administrator rights. Any failure in this block is
             ' swallowed and install goes on. SetValue creates the key if it does not exist yet.
-            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "DisplayIcon", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName)
-            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "DisplayName", "코어 메신저 서버")
-            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "DisplayVersion", "2.1.0.0")
-            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "Publisher", "Soltato")
-            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "UninstallString", Chr(34) & My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName & Chr(34) & " -uninstall")
-            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버", "URLInfoAbout", "www.soltato.com")
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & ProgramName, "DisplayIcon", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\" & ProgramFolder & "\" & ModuleName)
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & ProgramName, "DisplayName", ProgramName)
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & ProgramName, "DisplayVersion", ProgramVersion)
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & ProgramName, "Publisher", ProgramCompany)
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & ProgramName, "UninstallString", Chr(34) & My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\" & ProgramFolder & "\" & ModuleName & Chr(34) & " -uninstall")
+            Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & ProgramName, "URLInfoAbout", "www.soltato.com")
         Catch
         End Try
         Delay(300.0)    '조금 기다림 
         Label_06.Text = "제거 관리자를 생성 합니다." '상황 표시 
         DisplayProgress(100)    '프로그레스 표시 
         Try '제거 관리자 바로 가기 생성 
-            CreateShortCut(My.Computer.FileSystem.SpecialDirectories.Programs & ".\코어 메신저 서버\코어 메신저 서버 제거.lnk", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\Core Messenger Server\" & ModuleName, "-uninstall")
+            CreateShortCut(My.Computer.FileSystem.SpecialDirectories.Programs & ".\" & LinkGroup & "\" & LinkName & " 제거.lnk", My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\" & ProgramFolder & "\" & ModuleName, My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData & ".\" & ProgramFolder & "\" & ModuleName, "-uninstall")
         Catch
         End Try
         '메신저 서버 실행
         Delay(300.0)    '조금 기다림 
-        If ("Core Messenger Server.exe".Length > 0) Then '파일이 있으면 
+        If (ServiceFile <> "") Then '파일이 있으면 
             Try   ' 실행 
                 ' The server's own install step is started here, and its failure is ignored.
-                Process.Start(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server.exe", "-install")
+                Process.Start(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & ServiceFile, "-install")
             Catch
             End Try
             Delay(300.0)    '조금 기다림 
         End If
         '방화벽 등록
-        If ("Core Messenger Server.exe".Length > 0) Then '파일이 있으면 
-            RegisterFirewall("코어 메신저 서버", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server.exe") '방화벽 등록
+        If (FirewallFile <> "") Then '파일이 있으면 
+            RegisterFirewall(ProgramName, My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & FirewallFile) '방화벽 등록
             Delay(300.0)    '조금 기다림
         End If
         '리소스 정리 
@@ -234,12 +231,12 @@ Public Class Form_Main
     End Sub
     Private Sub Rollback()
         '부가적으로 설치한것을 롤백하는것이므로 예외처리
-        If ("Core Messenger Server.exe".Length > 0) Then '파일있으면 
-            UnRegisterFirewall("코어 메신저 서버", My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server\Core Messenger Server.exe") '방화벽에서 제거
+        If (FirewallFile <> "") Then '파일있으면 
+            UnRegisterFirewall(ProgramName, My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder & "\" & FirewallFile) '방화벽에서 제거
         End If
         ' Each step has its own Try, so one failure does not stop the rest of the rollback.
         Try    '제거 관리자 및 레지스트리 제거 
-            Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\코어 메신저 서버")
+            Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\" & ProgramName)
         Catch
         End Try
         Try    '프로그램 정보 제거 
@@ -249,20 +246,20 @@ Public Class Form_Main
         Try    '바로가기 제거  
             ' The shortcut group is removed both from the all-users start menu and from the
             ' current user's Programs folder, since either may hold it.
-            My.Computer.FileSystem.DeleteDirectory("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\코어 메신저 서버", FileIO.DeleteDirectoryOption.DeleteAllContents)
+            My.Computer.FileSystem.DeleteDirectory("C:\ProgramData\Microsoft\Windows\Start Menu\Programs\" & LinkGroup, FileIO.DeleteDirectoryOption.DeleteAllContents)
         Catch
         End Try
         Try    '바로가기 제거  
-            My.Computer.FileSystem.DeleteDirectory(My.Computer.FileSystem.SpecialDirectories.Programs & ".\코어 메신저 서버", FileIO.DeleteDirectoryOption.DeleteAllContents)
+            My.Computer.FileSystem.DeleteDirectory(My.Computer.FileSystem.SpecialDirectories.Programs & ".\" & LinkGroup, FileIO.DeleteDirectoryOption.DeleteAllContents)
         Catch
         End Try
         Try    '바로가기 제거  
-            My.Computer.FileSystem.DeleteFile(My.Computer.FileSystem.SpecialDirectories.Desktop & ".\코어 메신저 서버.lnk")
+            My.Computer.FileSystem.DeleteFile(My.Computer.FileSystem.SpecialDirectories.Desktop & ".\" & LinkName & ".lnk")
         Catch
         End Try
         Try    '폴더 제거  
             ' The program folder is removed only after the firewall rule, registry and shortcuts.
-            My.Computer.FileSystem.DeleteDirectory(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\Core Messenger Server", FileIO.DeleteDirectoryOption.DeleteAllContents)
+            My.Computer.FileSystem.DeleteDirectory(My.Computer.FileSystem.SpecialDirectories.ProgramFiles & ".\" & ProgramFolder, FileIO.DeleteDirectoryOption.DeleteAllContents)
         Catch
         End Try
         Try    '임시 폴더 제거 

@@ -89,9 +89,9 @@ Module Module_Process
     Public Sub ProcessKill()
         Dim sc As ServiceProcess.ServiceController
 
-        If "Core Messenger Server".Length > 0 Then
+        If ServiceName <> "" Then
             Try
-                sc = New ServiceProcess.ServiceController("Core Messenger Server")
+                sc = New ServiceProcess.ServiceController(ServiceName)
                 If sc.Status = ServiceProcess.ServiceControllerStatus.Running Then
                     sc.Stop()
                     ' This waits at most 20 s. A timeout throws into the empty Catch, and the
@@ -104,16 +104,15 @@ Module Module_Process
             End Try
         End If
 
-        If "Core Messenger Server.exe".Length > 0 Then
+        If ServiceFile <> "" Then
             Try
-                System.Diagnostics.Process.Start(My.Computer.FileSystem.SpecialDirectories.ProgramFiles + ".\Core Messenger Server\Core Messenger Server.exe", "-uninstall")
+                System.Diagnostics.Process.Start(My.Computer.FileSystem.SpecialDirectories.ProgramFiles + ".\" + ProgramFolder + "\" + ServiceFile, "-uninstall")
             Catch : End Try
             Delay(500) '// 0.5초 대기
 
             Try
-                ' ProcessName has no extension. The last dot is at 22, so "Core Messenger
-                ' Server.exe" becomes "Core Messenger Server".
-                Dim Process As String = Mid("Core Messenger Server.exe", 1, InStrRev("Core Messenger Server.exe", ".") - 1)
+                ' ProcessName has no extension, so the name is cut before the last dot.
+                Dim Process As String = Mid(ServiceFile, 1, InStrRev(ServiceFile, ".") - 1)
                 For Each oProcess As Process In System.Diagnostics.Process.GetProcesses
                     If (oProcess.ProcessName = Process) Then
                         oProcess.Kill()
@@ -149,7 +148,7 @@ Module Module_Process
     Public Const ProgramFile As String = "Core Messenger Server Manager.exe"
     Public Const ServiceName As String = "Core Messenger Server"
     Public Const ServiceFile As String = "Core Messenger Server.exe"
-    Public Const FileWallFile As String = "Core Messenger Server.exe"
+    Public Const FirewallFile As String = "Core Messenger Server.exe"
 
     Public Function RegisterFirewall(ByVal ProgramName As String, ByVal ProgramPath As String) As Boolean
         Dim TString As String = "netsh firewall add allowedprogram ""{1}"" ""{0}"" ENABLE"
