@@ -93,19 +93,19 @@ Public Class Service
                             serviceInstaller.Install(New Hashtable())
                             ' Both ports get fixed defaults, 38000 here and 38001 on the next
                             ' line.
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "ServicePort", 38000)
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "ExtendPort", 38001)
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "FileStorage", My.Application.Info.DirectoryPath & ".\Core Messenger Server Storage")
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "ConnectionString", "server=;database=;uid=;pwd=")
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "MessengerVersion", "")
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "MessengerURL", "")
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "ManagerID", "")
-                            WriteRegKey("Software\Soltato\Core Messenger Server", "ManagerPassword", "")
+                            WriteRegKey(ServerKey, "ServicePort", 38000)
+                            WriteRegKey(ServerKey, "ExtendPort", 38001)
+                            WriteRegKey(ServerKey, "FileStorage", My.Application.Info.DirectoryPath & ".\Core Messenger Server Storage")
+                            WriteRegKey(ServerKey, "ConnectionString", "server=;database=;uid=;pwd=")
+                            WriteRegKey(ServerKey, "MessengerVersion", "")
+                            WriteRegKey(ServerKey, "MessengerURL", "")
+                            WriteRegKey(ServerKey, "ManagerID", "")
+                            WriteRegKey(ServerKey, "ManagerPassword", "")
                         ElseIf command = "-uninstall" Then
                             ' The service is unregistered first, and only then is the whole
                             ' settings key removed.
                             serviceInstaller.Uninstall(Nothing)
-                            DeleteRegKey("Software\Soltato\Core Messenger Server")
+                            DeleteRegKey(ServerKey)
                         End If
                     End Using
                 End Using

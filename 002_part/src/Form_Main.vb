@@ -34,8 +34,7 @@ Public Class Form_Main
         ' 현재 서버 환경 설정 항목을 표시합니다.
         TextBox1.Text = ServerInfo.ConnectionString
         TextBox2.Text = ServerInfo.FileStorageFolder
-        ' The port is shown as text but saved through Val, so a value such as "80a" becomes 80 on
-        ' the next save.
+        ' The port is shown as text, and the save takes it only as a whole number.
         TextBox3.Text = ServerInfo.ServicePort
         TextBox4.Text = ServerInfo.MessengerURL
         TextBox5.Text = ServerInfo.MessengerVersion
@@ -348,18 +347,18 @@ Public Class Form_Main
         End If
 
         ' 환경설정 변경사항을 레지스트리에 적용합니다.
-        WriteRegKey("Software\Soltato\Core Messenger Server", "ConnectionString", Trim(TextBox1.Text))
-        WriteRegKey("Software\Soltato\Core Messenger Server", "FileStorage", Trim(TextBox2.Text))
+        WriteRegKey(ServerKey, "ConnectionString", Trim(TextBox1.Text))
+        WriteRegKey(ServerKey, "FileStorage", Trim(TextBox2.Text))
         ' The port checks above let only whole numbers through, so Val reads the whole text. The
         ' text fields are written trimmed.
-        WriteRegKey("Software\Soltato\Core Messenger Server", "ServicePort", Val(TextBox3.Text))
-        WriteRegKey("Software\Soltato\Core Messenger Server", "ExtendPort", Val(TextBox6.Text))
-        WriteRegKey("Software\Soltato\Core Messenger Server", "MessengerURL", Trim(TextBox4.Text))
-        WriteRegKey("Software\Soltato\Core Messenger Server", "MessengerVersion", Trim(TextBox5.Text))
-        WriteRegKey("Software\Soltato\Core Messenger Server", "ManagerID", Trim(TextBox8.Text))
+        WriteRegKey(ServerKey, "ServicePort", Val(TextBox3.Text))
+        WriteRegKey(ServerKey, "ExtendPort", Val(TextBox6.Text))
+        WriteRegKey(ServerKey, "MessengerURL", Trim(TextBox4.Text))
+        WriteRegKey(ServerKey, "MessengerVersion", Trim(TextBox5.Text))
+        WriteRegKey(ServerKey, "ManagerID", Trim(TextBox8.Text))
         ' Only the password goes through EncryptData. The other seven values are written as the
         ' administrator typed them.
-        WriteRegKey("Software\Soltato\Core Messenger Server", "ManagerPassword", EncryptData(Trim(TextBox7.Text)))
+        WriteRegKey(ServerKey, "ManagerPassword", EncryptData(Trim(TextBox7.Text)))
 
         ' This message is shown only after all eight WriteRegKey calls have returned.
         ShowMessageBox(Me, "코어 메신저 서버 관리자", "서버 설정 항목을 저장했습니다.", "", True)
