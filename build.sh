@@ -8,7 +8,7 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all PATH="$PWD/stubs/cmd/bin:$PATH" MONO_PATH="$PWD/stubs/OleDb/bin:$PWD/stubs/ServiceProcess/bin"
 for project in stubs/OleDb/OleDb.vbproj stubs/ServiceProcess/ServiceProcess.vbproj \
                stubs/IWshRuntimeLibrary/IWshRuntimeLibrary.vbproj stubs/cmd/cmd.vbproj \
-               001_part/src/App.vbproj 002_part/src/App.vbproj 003_My/src/App.vbproj \
+               src/Server/App.vbproj src/Manager/App.vbproj src/Setup/App.vbproj \
                tests/Server.Tests/Server.Tests.vbproj tests/Manager.Tests/Manager.Tests.vbproj \
                tests/Setup.Tests/Setup.Tests.vbproj; do
   dotnet build "$project" -nologo -v quiet -clp:ErrorsOnly

@@ -9,7 +9,7 @@ Imports Microsoft.Win32
 Public Class ManagerTests
     Implements IDisposable
 
-    Private Shared ReadOnly ServerExe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../001_part/src/bin/Core Messenger Server.exe"))
+    Private Shared ReadOnly ServerExe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../src/Server/bin/Core Messenger Server.exe"))
     Private ReadOnly Manager As Form_Main
 
     Public Sub New()

@@ -13,7 +13,7 @@ Public Class ServerFixture
     Public Const TestPort As Integer = 38100
     Public Shared ReadOnly TestConnectionString As String = If(Environment.GetEnvironmentVariable("MESSENGER_TEST_DB"), "server=localhost;database=coremessenger_test;uid=messenger;pwd=messenger")
     Public Shared ReadOnly StorageFolder As String = Path.Combine(Path.GetTempPath(), "messenger-test-" & Guid.NewGuid().ToString("N"))
-    Public Shared ReadOnly ServerExe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../001_part/src/bin/Core Messenger Server.exe"))
+    Public Shared ReadOnly ServerExe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../src/Server/bin/Core Messenger Server.exe"))
 
     Public Sub New()
         WriteSettings(TestPort, StorageFolder)

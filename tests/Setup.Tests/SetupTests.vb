@@ -41,7 +41,7 @@ Public Class SetupTests
         Press("Button_Install_ControlClick")
 
         Assert.Equal(CurrentInfo.Complete, IsCurrent)
-        Assert.Equal(File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../001_part/src/bin/Core Messenger Server.exe")), File.ReadAllBytes(ProgramFolder & "\Core Messenger Server.exe"))
+        Assert.Equal(File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../src/Server/bin/Core Messenger Server.exe")), File.ReadAllBytes(ProgramFolder & "\Core Messenger Server.exe"))
         Assert.True(File.Exists(ProgramFolder & "\Core Messenger Server Manager.exe"))
         Assert.True(File.Exists(ProgramFolder & "\Core Messenger.mdb"))
         Assert.Contains("Core Messenger Server Manager.exe", File.ReadAllText(ProgramGroup & "\코어 메신저 서버.lnk"))
