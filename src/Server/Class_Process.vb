@@ -1047,11 +1047,11 @@ Public Class Class_Process
         TempData = Split(TransData, Chr(2))
         UserList = Split(TempData(2), Chr(3))
 
-        For Each TempUserClass2In In UserList
-            If (TempUserClass2In.Length > 0) And (TempUserClass2In <> TempUserClass.UserID) Then
+        For Each TempUserID In UserList
+            If (TempUserID.Length > 0) And (TempUserID <> TempUserClass.UserID) Then
                 SyncLock UserClassList
                     Try
-                        TempUserClass2 = UserClassList.Item(TempUserClass2In)
+                        TempUserClass2 = UserClassList.Item(TempUserID)
                         TempUserClass2.SendData(TransactionCode & ResultValue.ToString & Crypt3.EncryptData(TransData))
                     Catch
                     End Try
@@ -1224,14 +1224,14 @@ Public Class Class_Process
             UserList = Split(TempData(2), Chr(3))
             TempData(1) = TempUserClass.UserID
             If MessengerDatabase.Connect Then
-                For Each TempUserClass2In In UserList
-                    If (TempUserClass2In IsNot Nothing) AndAlso (TempUserClass2In.Length > 0) Then
+                For Each TempUserID In UserList
+                    If (TempUserID IsNot Nothing) AndAlso (TempUserID.Length > 0) Then
                         Try
                             MessengerDatabase.Close()
                             With MessengerDatabase
                                 .DBCommand.CommandText = "Insert Into TB_GetMemoBox (MemoID, DestinationID, SenderID, MemoDate, MemoTitle, MemoData, FontInfo, FileName, ReadFlag) Values (@MemoID, @DestinationID, @SenderID, @MemoDate, @MemoTitle, @MemoData, @FontInfo, @FileName, @ReadFlag)"
                                 .DBCommand.Parameters.Add("@MemoID", OleDb.OleDbType.VarChar, TempData(0).Length)
-                                .DBCommand.Parameters.Add("@DestinationID", OleDb.OleDbType.VarChar, TempUserClass2In.Length)
+                                .DBCommand.Parameters.Add("@DestinationID", OleDb.OleDbType.VarChar, TempUserID.Length)
                                 .DBCommand.Parameters.Add("@SenderID", OleDb.OleDbType.VarChar, TempData(1).Length)
                                 .DBCommand.Parameters.Add("@MemoDate", OleDb.OleDbType.VarChar, 14)
                                 .DBCommand.Parameters.Add("@MemoTitle", OleDb.OleDbType.VarChar, TempData(6).Length)
@@ -1240,7 +1240,7 @@ Public Class Class_Process
                                 .DBCommand.Parameters.Add("@FileName", OleDb.OleDbType.VarChar, TempData(5).Length)
                                 .DBCommand.Parameters.Add("@ReadFlag", OleDb.OleDbType.Char, 1)
                                 .DBCommand.Parameters("@MemoID").Value = TempData(0)
-                                .DBCommand.Parameters("@DestinationID").Value = TempUserClass2In
+                                .DBCommand.Parameters("@DestinationID").Value = TempUserID
                                 .DBCommand.Parameters("@SenderID").Value = TempData(1)
                                 .DBCommand.Parameters("@MemoDate").Value = Format(Now, "yyyyMMddHHmmss")
                                 .DBCommand.Parameters("@MemoTitle").Value = TempData(6)
@@ -1260,12 +1260,12 @@ Public Class Class_Process
             Else
                 ResultValue = 9
             End If
-            For Each TempUserClass2In In UserList
-                If (TempUserClass2In <> TempUserClass.UserID) And (TempUserClass2In.Length > 0) Then
+            For Each TempUserID In UserList
+                If (TempUserID <> TempUserClass.UserID) And (TempUserID.Length > 0) Then
                     SyncLock UserClassList
                         Try
-                            TempUserClass2 = UserClassList.Item(TempUserClass2In)
-                            TempUserClass2.SendData("AS" & ResultValue.ToString & Crypt2.EncryptData(TempData(0) & Chr(2) & TempData(1) & Chr(2) & TempUserClass2In & Chr(2) & TempData(3) & Chr(2) & TempData(4) & Chr(2) & TempData(5) & Chr(2) & TempData(6)))
+                            TempUserClass2 = UserClassList.Item(TempUserID)
+                            TempUserClass2.SendData("AS" & ResultValue.ToString & Crypt2.EncryptData(TempData(0) & Chr(2) & TempData(1) & Chr(2) & TempUserID & Chr(2) & TempData(3) & Chr(2) & TempData(4) & Chr(2) & TempData(5) & Chr(2) & TempData(6)))
                         Catch
                         End Try
                     End SyncLock
@@ -1331,9 +1331,9 @@ Public Class Class_Process
                 Finally
                     MessengerDatabase.DBCommand.Parameters.Clear()
                 End Try
-                For Each TempUserClass2In In UserList
-                    If (TempUserClass2In IsNot Nothing) AndAlso (TempUserClass2In.Length > 0) Then
-                        TempQuery = "Insert Into TB_SendDetailMemoBox (MemoID, DestinationID, ReadFlag, MemoDate) Values ('" & SqlText(TempData(0)) & "', '" & SqlText(TempUserClass2In) & "', '" & SqlText(TempData(7)) & "', '')"
+                For Each TempUserID In UserList
+                    If (TempUserID IsNot Nothing) AndAlso (TempUserID.Length > 0) Then
+                        TempQuery = "Insert Into TB_SendDetailMemoBox (MemoID, DestinationID, ReadFlag, MemoDate) Values ('" & SqlText(TempData(0)) & "', '" & SqlText(TempUserID) & "', '" & SqlText(TempData(7)) & "', '')"
                         MessengerDatabase.Close()
                         MessengerDatabase.Execute(TempQuery)
                         Try
@@ -1341,7 +1341,7 @@ Public Class Class_Process
                             With MessengerDatabase
                                 .DBCommand.CommandText = "Insert Into TB_GetMemoBox (MemoID, DestinationID, SenderID, MemoTitle, MemoData, FontInfo, FileName, ReadFlag, MemoDate) Values (@MemoID, @DestinationID, @SenderID, @MemoTitle, @MemoData, @FontInfo, @FileName, @ReadFlag, @MemoDate)"
                                 .DBCommand.Parameters.Add("@MemoID", OleDb.OleDbType.VarChar, TempData(0).Length)
-                                .DBCommand.Parameters.Add("@DestinationID", OleDb.OleDbType.VarChar, TempUserClass2In.Length)
+                                .DBCommand.Parameters.Add("@DestinationID", OleDb.OleDbType.VarChar, TempUserID.Length)
                                 .DBCommand.Parameters.Add("@SenderID", OleDb.OleDbType.VarChar, TempData(1).Length)
                                 .DBCommand.Parameters.Add("@MemoTitle", OleDb.OleDbType.VarChar, TempData(6).Length)
                                 .DBCommand.Parameters.Add("@MemoData", OleDb.OleDbType.VarChar, TempData(4).Length)
@@ -1350,7 +1350,7 @@ Public Class Class_Process
                                 .DBCommand.Parameters.Add("@ReadFlag", OleDb.OleDbType.Char, 1)
                                 .DBCommand.Parameters.Add("@MemoDate", OleDb.OleDbType.VarChar, 14)
                                 .DBCommand.Parameters("@MemoID").Value = TempData(0)
-                                .DBCommand.Parameters("@DestinationID").Value = TempUserClass2In
+                                .DBCommand.Parameters("@DestinationID").Value = TempUserID
                                 .DBCommand.Parameters("@SenderID").Value = TempData(1)
                                 .DBCommand.Parameters("@MemoTitle").Value = TempData(6)
                                 .DBCommand.Parameters("@MemoData").Value = TempData(4)
@@ -1370,12 +1370,12 @@ Public Class Class_Process
             Else
                 ResultValue = 9
             End If
-            For Each TempUserClass2In In UserList
-                If (TempUserClass2In <> TempUserClass.UserID) And (TempUserClass2In.Length > 0) Then
+            For Each TempUserID In UserList
+                If (TempUserID <> TempUserClass.UserID) And (TempUserID.Length > 0) Then
                     SyncLock UserClassList
                         Try
-                            TempUserClass2 = UserClassList.Item(TempUserClass2In)
-                            TempUserClass2.SendData("AS" & ResultValue.ToString & Crypt2.EncryptData(TempData(0) & Chr(2) & TempData(1) & Chr(2) & TempUserClass2In & Chr(2) & TempData(3) & Chr(2) & TempData(4) & Chr(2) & TempData(5) & Chr(2) & TempData(6) & Chr(2) & TempData(2)))
+                            TempUserClass2 = UserClassList.Item(TempUserID)
+                            TempUserClass2.SendData("AS" & ResultValue.ToString & Crypt2.EncryptData(TempData(0) & Chr(2) & TempData(1) & Chr(2) & TempUserID & Chr(2) & TempData(3) & Chr(2) & TempData(4) & Chr(2) & TempData(5) & Chr(2) & TempData(6) & Chr(2) & TempData(2)))
                         Catch
                         End Try
                     End SyncLock
@@ -1411,11 +1411,11 @@ Public Class Class_Process
         UserList = Split(TempData(2), Chr(3))
 
         Try
-            For Each TempUserClass2In In UserList
-                If (TempUserClass2In <> TempUserClass.UserID) And (TempUserClass2In.Length > 0) Then
+            For Each TempUserID In UserList
+                If (TempUserID <> TempUserClass.UserID) And (TempUserID.Length > 0) Then
                     SyncLock UserClassList
                         Try
-                            TempUserClass2 = UserClassList.Item(TempUserClass2In)
+                            TempUserClass2 = UserClassList.Item(TempUserID)
                             TempUserClass2.SendData(TransactionCode & ResultValue.ToString & Crypt3.EncryptData(TransData))
                         Catch
                         End Try
@@ -1882,11 +1882,11 @@ GetFileDataError:
         TempData = Split(TransData, Chr(2))
         UserList = Split(TempData(1), Chr(3))
 
-        For Each TempUserClass2In In UserList
-            If (TempUserClass2In <> TempUserClass.UserID) And (TempUserClass2In.Length > 0) Then
+        For Each TempUserID In UserList
+            If (TempUserID <> TempUserClass.UserID) And (TempUserID.Length > 0) Then
                 SyncLock UserClassList
                     Try
-                        TempUserClass2 = UserClassList.Item(TempUserClass2In)
+                        TempUserClass2 = UserClassList.Item(TempUserID)
                         TempUserClass2.SendData("BE" & ResultValue.ToString & Crypt3.EncryptData(TempUserClass.UserID & Chr(2) & TempData(0)))
                     Catch
                     End Try
@@ -1915,11 +1915,11 @@ GetFileDataError:
         TempData = Split(TransData, Chr(2))
         UserList = Split(TempData(2), Chr(3))
 
-        For Each TempUserClass2In In UserList
-            If (TempUserClass2In <> TempUserClass.UserID) And (TempUserClass2In.Length > 0) Then
+        For Each TempUserID In UserList
+            If (TempUserID <> TempUserClass.UserID) And (TempUserID.Length > 0) Then
                 SyncLock UserClassList
                     Try
-                        TempUserClass2 = UserClassList.Item(TempUserClass2In)
+                        TempUserClass2 = UserClassList.Item(TempUserID)
                         TempUserClass2.SendData("BF" & ResultValue.ToString & Crypt3.EncryptData(TempUserClass.UserID & Chr(2) & TempData(0) & Chr(2) & TempData(1)))
                     Catch
                     End Try
